@@ -63,6 +63,8 @@ Module Common
         Try
             'Save all directories, regardless of their attributes, into the array SubDirs
             SubDirs = Directory.GetDirectories(Path, SearchString)
+            ' Name order, as the callers expect; Mono lists the folders in disk order.
+            Array.Sort(SubDirs)
 
         Catch ex As Exception
             MsgBox(ex.Message, MsgBoxStyle.Critical, "GetAllIndexes_Error")
