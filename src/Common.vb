@@ -123,6 +123,8 @@ Module Common
         Dim iIdx, iVal, iCnt, iCnt2, iCntErr, iCntEmp As Integer
 
         Try
+            ' The lists hold this scan's findings only.
+            Erase aIdxErr, aIdxEmp
             ' SubDirs must first be filled by GetAllIndexes for this same Path. It is a snapshot
             ' array, so renaming folders inside the loop does not disturb the enumeration. Any
             ' exception ends the whole scan, leaving later folders unchecked.
@@ -138,9 +140,8 @@ Module Common
                     End Select
                 Next
 
-                ' This assumes each SDir starts with Path followed by exactly one separator. For
-                ' example, Path "C:\Lib" and SDir "C:\Lib\IDX00012" give "IDX00012".
-                Dim sIdx As String = SDir.Substring(Len(Path) + 1) 'Get index name
+                ' The folder's own name, also when Path is a drive root such as "D:\".
+                Dim sIdx As String = IO.Path.GetFileName(SDir) 'Get index name
 
                 'Is index folder empty?
                 If iVal = 0 And iCnt = 0 Then
@@ -155,8 +156,9 @@ Module Common
                         'Rename the empty index folder
                         Directory.Move(SDir, Path & "\_!" & IO.Path.GetFileName(SDir))
                     End If
-                    'If index fragments are not complete (missing INDEX/SNAP/MACDEPS or bitmaps)
-                ElseIf iVal < 3 Or iCnt = 0 Then
+                    'If index fragments are not complete (no INDEX/SNAP/MACDEPS entry or no bitmap);
+                    'older libraries have only the INDEX entry
+                ElseIf iVal = 0 Or iCnt = 0 Then
                     If UCase(sIdx) <> "IDX00000" Then
                         'Add index name to error list
                         ReDim Preserve aIdxErr(iCntErr)

@@ -149,9 +149,8 @@ Public Class Form1
 
                 Form2.lblInfo.Text = res.GetString("lbl1_1")
                 For Each sDirs In SubDirs
-                    ' Strips the archive path and its backslash, e.g. "D:\Lib\idx3" with sLibPath
-                    ' "D:\Lib" gives "idx3".
-                    sIndexes = sIndexes & sDirs.Substring(Len(sLibPath) + 1) & Chr(13) & Chr(10)
+                    ' The folder's own name, e.g. "D:\Lib\idx3" gives "idx3".
+                    sIndexes = sIndexes & Path.GetFileName(sDirs) & Chr(13) & Chr(10)
                 Next
 
                 ' Culture-formatted timestamp shared by every backup of this run; separators other
@@ -231,7 +230,7 @@ Public Class Form1
                 sLogInfo = "RepLib" & Chr(13) & Chr(10) & _
                            "-------------------------------------" & Chr(13) & Chr(10) & _
                            res.GetString("tmpLog1") & sLibPath & Chr(13) & Chr(10) & _
-                           res.GetString("tmpLog2") & Date.Today & DateTime.Now & _
+                           res.GetString("tmpLog2") & DateTime.Now & _
                            Chr(13) & Chr(10) & Chr(13) & Chr(10) & _
                             res.GetString("tmpLog3") & Chr(13) & Chr(10) & _
                                 AddEmptyIndexToString() & Chr(13) & Chr(10) & Chr(13) & Chr(10) & _

@@ -34,17 +34,18 @@ Module IndicesDat
     Public Sub ReadIndicesDat(ByVal Path As String)
         If File.Exists(Path) Then
             Dim c_iso8859_1 As Encoding = Encoding.GetEncoding(1252)
-            Dim fs As FileStream = New FileStream(Path, FileMode.Open)
-            Dim br As BinaryReader = New BinaryReader(fs, c_iso8859_1)
-            iUnusedIdx = br.ReadInt16
-            ReDim IndicesDatList(8191) 'hier werden alle Indizes fuer die Bibliothek aufbereitet
-            Dim i As Integer
-            For i = 0 To 8191
-                IndicesDatList(i).iByteNr = i
-                IndicesDatList(i).bDezWert = br.ReadByte()
-            Next i
-            br.Close()
-            fs.Close()
+            Using fs As FileStream = New FileStream(Path, FileMode.Open)
+                Dim br As BinaryReader = New BinaryReader(fs, c_iso8859_1)
+                iUnusedIdx = br.ReadUInt16
+                ReDim IndicesDatList(8191) 'hier werden alle Indizes fuer die Bibliothek aufbereitet
+                Dim i As Integer
+                For i = 0 To 8191
+                    IndicesDatList(i).iByteNr = i
+                    IndicesDatList(i).bDezWert = br.ReadByte()
+                Next i
+                br.Close()
+                fs.Close()
+            End Using
         Else
             MsgBox(Common.res.GetString("msgbox3_1"), MsgBoxStyle.Critical, "Sub_ReadIndicesDat")
         End If
@@ -80,9 +81,9 @@ Module IndicesDat
             Dim iByte As Integer
             Dim d As String
             For Each f As String In SubDirs
-                d = f.Substring(Len(Path) + 1)
-                ' Skips the path, its separator and a three-character prefix. A name that is not a
-                ' number throws, and the catch ends the loop for all later folders.
+                d = IO.Path.GetFileName(f)
+                ' Skips the three-character prefix; a folder whose rest is not a number is no index.
+                If Not IsNumeric(d.Substring(3)) Then Continue For
                 Dim iUniqueNr As UInteger = d.Substring(3)
 
                 ' Index 13 gives byte 1. Numbers of 65536 and up give a byte past 8191, which
@@ -126,8 +127,9 @@ Module IndicesDat
         uLast = 0
         Try
             For Each f As String In SubDirs
-                ' Len(Path) + 4 skips the separator and the three-character prefix in one step.
-                uIdxNr = f.Substring(Len(Path) + 4)
+                ' Skips the three-character prefix; a folder whose rest is not a number is no index.
+                If Not IsNumeric(IO.Path.GetFileName(f).Substring(3)) Then Continue For
+                uIdxNr = IO.Path.GetFileName(f).Substring(3)
                 If uIdxNr <> uLast Then
                     Return uLast
                 Else

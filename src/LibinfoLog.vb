@@ -22,11 +22,12 @@ Module LibinfoLog
     ''' before it.
     ''' </summary>
     Public Sub ReadLibinfoLog(ByVal Path As String)
+        Dim sr As StreamReader = Nothing
         Try
             Dim sLine As String, s() As String
             Dim iCount As Integer
             Dim c_iso8859_1 As Encoding = Encoding.GetEncoding(1252)
-            Dim sr As StreamReader = New StreamReader(Path, c_iso8859_1)
+            sr = New StreamReader(Path, c_iso8859_1)
             Do Until sr.Peek() = -1
                 sLine = sr.ReadLine()
                 s = sLine.Split(vbTab)
@@ -48,6 +49,8 @@ Module LibinfoLog
             sr.Close()
         Catch Ex As Exception
             MsgBox(Ex.Message, MsgBoxStyle.Critical, "Sub_ReadLibinfoLog")
+        Finally
+            If sr IsNot Nothing Then sr.Close()
         End Try
     End Sub
 

@@ -31,9 +31,10 @@ Module LibinfoSys
     ''' + 9 + 1 + 1 + 1 + 9 = 23 bytes. With zero entries the old list is kept.
     ''' </summary>
     Public Sub ReadLibinfoSys(ByVal Path As String)
+        Dim fs As FileStream = Nothing
         Try
             Dim c_iso8859_1 As Encoding = Encoding.GetEncoding(1252)
-            Dim fs As FileStream = New FileStream(Path, FileMode.Open)
+            fs = New FileStream(Path, FileMode.Open)
             Dim br As BinaryReader = New BinaryReader(fs, c_iso8859_1)
             iRes1 = br.ReadInt16
             cVers = br.ReadChars(9)
@@ -54,6 +55,8 @@ Module LibinfoSys
             fs.Close()
         Catch Ex As Exception
             MsgBox(Ex.Message, MsgBoxStyle.Critical, "Sub_ReadLibinfoSys")
+        Finally
+            If fs IsNot Nothing Then fs.Close()
         End Try
     End Sub
 
@@ -63,10 +66,11 @@ Module LibinfoSys
     ''' 23-byte records.
     ''' </summary>
     Public Sub WriteLibinfoSys(ByVal Path As String)
+        Dim fs As FileStream = Nothing
         Try
             Dim iCount As Integer
             Dim c_iso8859_1 As Encoding = Encoding.GetEncoding(1252)
-            Dim fs As FileStream = New FileStream(Path, FileMode.Create)
+            fs = New FileStream(Path, FileMode.Create)
             Dim bw As BinaryWriter = New BinaryWriter(fs, c_iso8859_1)
             bw.Write(Common.IntegerToUint16(iRes1))
             bw.Write(cVers)
@@ -85,6 +89,8 @@ Module LibinfoSys
             fs.Close()
         Catch Ex As Exception
             MsgBox(Ex.Message, MsgBoxStyle.Critical, "Sub_WriteLibinfoSys")
+        Finally
+            If fs IsNot Nothing Then fs.Close()
         End Try
     End Sub
     ''' <summary>
@@ -100,7 +106,9 @@ Module LibinfoSys
         Dim d As String
         Try
             For Each f As String In SubDirs
-                d = f.Substring(Len(Path) + 1)
+                d = IO.Path.GetFileName(f)
+                ' A folder whose name after the prefix is not a number is no index.
+                If Not IsNumeric(d.Substring(3)) Then Continue For
                 iIDNr = d.Substring(3)
                 If iIDNr > 0 Then
                     lPos1 = SearchIndexNr1(iIDNr)

@@ -33,10 +33,11 @@ Module LibraryDat
     Public LibraryDatListNeu(0) As LibraryDatType
 
     Sub ReadLibraryDat(ByVal Path As String)
+        Dim fs As System.IO.FileStream = Nothing
         Try
             Dim encLat1 As System.Text.Encoding = System.Text.Encoding.GetEncoding(1252)
             ' Create a new file stream for reading.
-            Dim fs As New System.IO.FileStream(Path, _
+            fs = New System.IO.FileStream(Path, _
                 System.IO.FileMode.Open)
             ' Create an instance of a BinaryReader.
             Dim br As New System.IO.BinaryReader(fs, encLat1)
@@ -67,14 +68,17 @@ Module LibraryDat
             fs.Close()
         Catch ex As Exception
             MsgBox(ex.Message, MsgBoxStyle.Critical, "Sub_ReadLibraryDat")
+        Finally
+            If fs IsNot Nothing Then fs.Close()
         End Try
     End Sub
 
     Sub WriteLibraryDat(ByVal Path As String)
+        Dim fs As System.IO.FileStream = Nothing
         Try
             Dim encLat1 As System.Text.Encoding = System.Text.Encoding.GetEncoding(1252)
             ' Create a new file.
-            Dim fs As New System.IO.FileStream(Path, _
+            fs = New System.IO.FileStream(Path, _
                 System.IO.FileMode.Create)
             ' Create an instance of a BinaryWriter.
             Dim br As New System.IO.BinaryWriter(fs, encLat1)
@@ -107,6 +111,8 @@ Module LibraryDat
             fs.Close()
         Catch ex As Exception
             MsgBox(ex.Message, MsgBoxStyle.Critical, "Sub_WriteLibraryDat")
+        Finally
+            If fs IsNot Nothing Then fs.Close()
         End Try
     End Sub
 
@@ -123,10 +129,10 @@ Module LibraryDat
             Dim sHelp1, sHelp2 As String
             For Each HelpString As String In SubDirs
                 sHelp2 = HelpString
-                ' Skips Path, the separator and the first three characters of the folder name; the
-                ' rest must be numeric, so "C:\Lib\abc17" gives 17. A non-numeric remainder throws
-                ' and ends the scan before ulNumIdx is updated.
-                sHelp1 = sHelp2.Substring(Len(Path) + 1)
+                ' Skips the first three characters of the folder name, so "C:\Lib\abc17" gives 17. A
+                ' folder whose rest is not a number is no index.
+                sHelp1 = IO.Path.GetFileName(sHelp2)
+                If Not IsNumeric(sHelp1.Substring(3)) Then Continue For
                 ulHelpIndexNr = CUInt(sHelp1.Substring(3))
                 ' Folders numbered 0 are ignored.
                 If ulHelpIndexNr > 0 Then

@@ -30,11 +30,12 @@ Module LibrarydLog
         Dim Data() As String
         Dim Data2() As String
         Dim Idx As Integer
+        Dim objReader As StreamReader = Nothing
 
         Try
             Dim encLat1 As System.Text.Encoding = System.Text.Encoding.GetEncoding(1252)
             ' Create a new file stream for reading.
-            Dim objReader As New StreamReader(Path, encLat1)
+            objReader = New StreamReader(Path, encLat1)
 
             ' Read and process lines from the text file until the
             ' end of the file is reached.
@@ -56,6 +57,8 @@ Module LibrarydLog
             objReader.Close()
         Catch ex As Exception
             MsgBox(ex.Message, MsgBoxStyle.Critical, "Sub_ReadLibrarydLog")
+        Finally
+            If objReader IsNot Nothing Then objReader.Close()
         End Try
     End Sub
 

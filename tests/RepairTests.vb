@@ -22,15 +22,27 @@ Public Class RepairTests
     Private Shared ReadOnly Complete() As String = {"INDEX", "SNAP", "MACDEPS", "BITMAP"}
 
     ''' <summary>
-    ''' Complete folders 0, 1, 2, 5 and 7 (made out of order), 3 empty, 4 fragmented, and both logs
-    ''' with entries 1 to 6.
+    ''' Runs the steps on their own thread: a step that ends in its MsgBox waits for a click, which
+    ''' fails the test after 30 s.
+    ''' </summary>
+    Private Shared Sub RunWithoutMessage(ByVal Steps As Action)
+        Dim t As New Threading.Thread(Sub() Steps())
+        t.IsBackground = True
+        t.Start()
+        Assert.True(t.Join(30000), "A step showed an error message.")
+    End Sub
+
+    ''' <summary>
+    ''' Complete folders 0, 1, 2, 5 and 7 (made out of order), 3 empty, 4 fragmented, a copy
+    ''' idx00002.old that is no index, and both logs with entries 1 to 6.
     ''' </summary>
     Private Shared Function NewLibrary() As String
         Dim sLib As String = NewFolder()
         For Each n As Integer In {7, 5, 2, 1, 0}
             MakeIndex(sLib, "idx0000" & n, Complete)
         Next
-        MakeIndex(sLib, "idx00004", "INDEX", "BITMAP")
+        MakeIndex(sLib, "idx00002.old", Complete)
+        MakeIndex(sLib, "idx00004", "BITMAP")
         MakeIndex(sLib, "idx00003")
         Dim sInfo As String = "", sLibd As String = ""
         For n As Integer = 1 To 6
@@ -49,30 +61,32 @@ Public Class RepairTests
         ' The steps of Form1.btnStart_Click after OK, in its order.
         GetAllIndexes(sLib, "idx*")
         Assert.True(CheckLibrary(sLib))
-        SearchEmptyOrFragmentIndex(sLib)
-        GetAllIndexes(sLib, "idx*")
-        InitIndicesDat()
-        iUnusedIdx = SearchLowestUnusedIdxNr(sLib)
-        SetValuesInIndicesDatList(sLib)
-        WriteIndicesDat(sLib & "\indices.dat")
-        ReadLibinfoLog(sLib & "\libinfo.log")
-        AddValuesToLibinfoSys()
-        SearchNotExistIndexes(sLib)
-        AddValuesToLibinfoLogList()
-        WriteLibinfoSys(sLib & "\libinfo.sys")
-        WriteLibinfoLog(sLib & "\libinfo.log")
-        ReadLibrarydLog(sLib & "\libraryd.log")
-        AddValuesToLibraryDat()
-        SearchNotExistIndexInLibraryDat(sLib)
-        AddValuesToLibraryLogList()
-        WriteLibraryDat(sLib & "\library.dat")
-        WriteLibrarydLog(sLib & "\libraryd.log")
+        RunWithoutMessage(Sub()
+                              SearchEmptyOrFragmentIndex(sLib)
+                              GetAllIndexes(sLib, "idx*")
+                              InitIndicesDat()
+                              iUnusedIdx = SearchLowestUnusedIdxNr(sLib)
+                              SetValuesInIndicesDatList(sLib)
+                              WriteIndicesDat(sLib & "\indices.dat")
+                              ReadLibinfoLog(sLib & "\libinfo.log")
+                              AddValuesToLibinfoSys()
+                              SearchNotExistIndexes(sLib)
+                              AddValuesToLibinfoLogList()
+                              WriteLibinfoSys(sLib & "\libinfo.sys")
+                              WriteLibinfoLog(sLib & "\libinfo.log")
+                              ReadLibrarydLog(sLib & "\libraryd.log")
+                              AddValuesToLibraryDat()
+                              SearchNotExistIndexInLibraryDat(sLib)
+                              AddValuesToLibraryLogList()
+                              WriteLibraryDat(sLib & "\library.dat")
+                              WriteLibrarydLog(sLib & "\libraryd.log")
+                          End Sub)
 
         Assert.True(Directory.Exists(Path.Combine(sLib, "_!idx00003")))
         Assert.True(Directory.Exists(Path.Combine(sLib, "_!idx00004")))
-        Assert.EndsWith("_!idx00003" & vbNewLine, AddEmptyIndexToString())
-        Assert.EndsWith("_!idx00004" & vbNewLine, AddFragmentIndexToString())
-        Assert.Equal(5, SubDirs.Length)
+        Assert.Equal("_!idx00003" & vbNewLine, AddEmptyIndexToString())
+        Assert.Equal("_!idx00004" & vbNewLine, AddFragmentIndexToString())
+        Assert.Equal(6, SubDirs.Length)
 
         iUnusedIdx = 0
         ReadIndicesDat(sLib & "\indices.dat")
@@ -122,14 +136,20 @@ Public Class RepairTests
         MakeIndex(sLib, "idx00012", "MONOBITMAP.BMP")
         MakeIndex(sLib, "idx00013", "INDEX", "SNAP", "MACDEPS", "MONOBITMAP.BMP")
         MakeIndex(sLib, "idx00014", "readme.txt")
+        ' An older library's index has only the INDEX entry.
+        MakeIndex(sLib, "idx00015", "INDEX", "CLRBITMAP.BMP")
 
         GetAllIndexes(sLib, "idx*")
         SearchEmptyOrFragmentIndex(sLib)
 
         GetAllIndexes(sLib, "idx*")
-        Assert.Equal({"idx00000", "idx00010", "idx00013"}, SubDirs.Select(Function(d) Path.GetFileName(d)))
-        Assert.EndsWith("_!idx00014" & vbNewLine, AddEmptyIndexToString())
-        Assert.EndsWith("_!idx00011" & vbNewLine & "_!idx00012" & vbNewLine, AddFragmentIndexToString())
+        Assert.Equal({"idx00000", "idx00010", "idx00013", "idx00015"}, SubDirs.Select(Function(d) Path.GetFileName(d)))
+        Assert.Equal("_!idx00014" & vbNewLine, AddEmptyIndexToString())
+        Assert.Equal("_!idx00011" & vbNewLine & "_!idx00012" & vbNewLine, AddFragmentIndexToString())
+
+        ' A second scan finds nothing and reports nothing.
+        SearchEmptyOrFragmentIndex(sLib)
+        Assert.Equal("", AddEmptyIndexToString() & AddFragmentIndexToString())
     End Sub
 
     <Fact>
@@ -145,6 +165,17 @@ Public Class RepairTests
         Assert.Equal(&H81, CInt(IndicesDatList(0).bDezWert))
         Assert.Equal(&H21, CInt(IndicesDatList(1).bDezWert))
         Assert.Equal(&H80, CInt(IndicesDatList(8191).bDezWert))
+    End Sub
+
+    <Fact>
+    Public Sub IndicesDatKeepsAnUnusedNumberFrom32768Up()
+        Dim sFile As String = Path.Combine(NewFolder(), "indices.dat")
+        InitIndicesDat()
+        iUnusedIdx = 40000
+        WriteIndicesDat(sFile)
+        iUnusedIdx = 0
+        ReadIndicesDat(sFile)
+        Assert.Equal(40000UI, iUnusedIdx)
     End Sub
 
     <Fact>
