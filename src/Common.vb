@@ -77,7 +77,7 @@ Module Common
     ''' Check a integer value for "unsigned short" capabilities. The value must be higher then 0 and under 65536. When value is higher the result is a OverflowException
     ''' </summary>
     ''' <param name="value">The value which is the given integer</param>
-    ''' <remarks>An OverwolfException is also thrown, if the value not fits to a ushort capable number!</remarks>
+    ''' <remarks>An OverflowException is also thrown, if the value not fits to a ushort capable number!</remarks>
     ''' <returns>Returns the integer as a "unsigned short" compiled value.</returns>
     Public Function IntegerToUint16(ByVal value As Integer) As UInt16
         ' Negative values pass this check. UInt16.Parse then throws an OverflowException for them,
@@ -93,7 +93,7 @@ Module Common
     ''' Check a long value for "unsigned integer" capabilities. The value must be higher then 0 and under 4294967296. When value is higher the result is a OverflowException
     ''' </summary>
     ''' <param name="value">The value which is the given long value</param>
-    ''' <remarks>An OverwolfException is also thrown, if the value not fits to a uint capable number!</remarks>
+    ''' <remarks>An OverflowException is also thrown, if the value not fits to a uint capable number!</remarks>
     ''' <returns>Returns the long value as a "unsigned interger" compiled value.</returns>
     Public Function LongToUint32(ByVal value As Long) As UInt32
         ' Negative values pass this check too. UInt32.Parse rejects them with an
