@@ -120,7 +120,7 @@ Module Common
     ''' <remarks>The DirInfo for the Path parameter requered, else the SubDirs will be empty.</remarks>
     ''' <history>03-16-2010 Fixed issue with empty indexes. IDXI yould be skipped.</history>
     Public Sub SearchEmptyOrFragmentIndex(ByVal Path As String)
-        Dim iIdx, iVal, iCnt, iCnt2, iCntErr, iCntEmp As Integer
+        Dim iIdx, iVal, iCnt, iCntErr, iCntEmp As Integer
 
         Try
             ' The lists hold this scan's findings only.
@@ -267,7 +267,7 @@ Module Common
     Public Function HexToDecimal(ByVal sHex As String) As Long
         ' The "&H" prefix makes the VB string conversion read the text as hexadecimal, so "FF"
         ' gives 255. Text that is not hex throws an InvalidCastException.
-        Return CLng(CType("&H" & sHex, Long))
+        Return CLng("&H" & sHex)
 
     End Function
 
@@ -277,7 +277,7 @@ Module Common
     ''' <param name="lDecimal">The string contains the decimal number</param>
     ''' <returns>String of the converted decimal number</returns>
     Public Function DecimalToHex(ByVal lDecimal As Long) As String
-        Return CStr(Hex(lDecimal))
+        Return Hex(lDecimal)
 
     End Function
 

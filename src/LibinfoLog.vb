@@ -31,10 +31,7 @@ Module LibinfoLog
             Do Until sr.Peek() = -1
                 sLine = sr.ReadLine()
                 s = sLine.Split(vbTab)
-                Dim s1 As String = s(2)
-                Dim d() As String
-                Dim s2 As String = s1
-                d = s2.Split(".")
+                Dim d() As String = s(2).Split(".")
                 ' Resizing to exactly iCount entries drops old entries beyond the file's length,
                 ' but an empty file leaves the old list untouched.
                 ReDim Preserve LibinfoLogList(iCount)

@@ -126,12 +126,11 @@ Module LibraryDat
             Dim ulHelp As UInt32
             Dim ulHelpIndexNr As UInt32
             Dim lHelp As Long
-            Dim sHelp1, sHelp2 As String
+            Dim sHelp1 As String
             For Each HelpString As String In SubDirs
-                sHelp2 = HelpString
                 ' Skips the first three characters of the folder name, so "C:\Lib\abc17" gives 17. A
                 ' folder whose rest is not a number is no index.
-                sHelp1 = IO.Path.GetFileName(sHelp2)
+                sHelp1 = IO.Path.GetFileName(HelpString)
                 If Not IsNumeric(sHelp1.Substring(3)) Then Continue For
                 ulHelpIndexNr = CUInt(sHelp1.Substring(3))
                 ' Folders numbered 0 are ignored.
