@@ -287,9 +287,9 @@ Module Common
     ''' <param name="sString">The string contains null-values</param>
     ''' <returns>The string without null-values</returns>
     Public Function RemoveNullTermination(ByVal sString As String) As String
-        ' This keeps only the text before the first null, so "AB" & Chr(0) & "CD" gives "AB". A
+        ' This keeps only the text before the first null, so "AB" & vbNullChar & "CD" gives "AB". A
         ' string without a null is returned unchanged.
-        Return sString.Split(New Char() {Chr(0)})(0)
+        Return sString.Split(New Char() {vbNullChar})(0)
 
     End Function
 
@@ -302,7 +302,7 @@ Module Common
 
         ' An empty string throws here, because the start index becomes -1. Only a single trailing
         ' null is removed.
-        If sString.Substring(sString.Length - 1, 1) = Chr(0) Then
+        If sString.Substring(sString.Length - 1, 1) = vbNullChar Then
             Return sString.Substring(0, sString.Length - 1)
         Else : Return sString
         End If

@@ -43,7 +43,7 @@ Public Class Form1
         End If
 
         lblTitle.Text = res.GetString("lbl2_1")
-        txtInfo.Text = res.GetString("lbl2_2") & Chr(13) & Chr(10) & res.GetString("lbl2_3") & Chr(13) & Chr(10) & Chr(13) & Chr(10) & res.GetString("lbl2_4") & Chr(13) & Chr(10) & res.GetString("lbl2_5") & Chr(13) & Chr(10) & Chr(13) & Chr(10) & Chr(13) & Chr(10) & res.GetString("lbl2_6") & Chr(13) & Chr(10) & res.GetString("lbl2_7")
+        txtInfo.Text = res.GetString("lbl2_2") & vbCrLf & res.GetString("lbl2_3") & vbCrLf & vbCrLf & res.GetString("lbl2_4") & vbCrLf & res.GetString("lbl2_5") & vbCrLf & vbCrLf & vbCrLf & res.GetString("lbl2_6") & vbCrLf & res.GetString("lbl2_7")
 
         ' Start stays hidden until OK is pressed, then takes OK's place.
         btnStart.Visible = False
@@ -119,7 +119,7 @@ Public Class Form1
         If (iSubDirs = 0) Or (bChkLib = False) Then
 
             ' Choosed path is wrong, NO library found -> EXIT
-            MyResult = MsgBox(res.GetString("msgbox1_1") & sLibPath & res.GetString("msgbox1_2") & Chr(13) & Chr(10) & Chr(13) & Chr(10) & res.GetString("msgbox1_3"), MsgBoxStyle.Critical, res.GetString("msgbox1_4"))
+            MyResult = MsgBox(res.GetString("msgbox1_1") & sLibPath & res.GetString("msgbox1_2") & vbCrLf & vbCrLf & res.GetString("msgbox1_3"), MsgBoxStyle.Critical, res.GetString("msgbox1_4"))
 
         ElseIf (iSubDirs > 0) And (bChkLib = True) Then
 
@@ -150,7 +150,7 @@ Public Class Form1
                 Form2.lblInfo.Text = res.GetString("lbl1_1")
                 For Each sDirs In SubDirs
                     ' The folder's own name, e.g. "D:\Lib\idx3" gives "idx3".
-                    sIndexes = sIndexes & Path.GetFileName(sDirs) & Chr(13) & Chr(10)
+                    sIndexes = sIndexes & Path.GetFileName(sDirs) & vbCrLf
                 Next
 
                 ' Culture-formatted timestamp shared by every backup of this run; separators other
@@ -227,33 +227,33 @@ Public Class Form1
                 Form2.lblInfo.Text = res.GetString("lbl1_7")
 
                 ' Write informations to RepLib.log
-                sLogInfo = "RepLib" & Chr(13) & Chr(10) & _
-                           "-------------------------------------" & Chr(13) & Chr(10) & _
-                           res.GetString("tmpLog1") & sLibPath & Chr(13) & Chr(10) & _
+                sLogInfo = "RepLib" & vbCrLf & _
+                           "-------------------------------------" & vbCrLf & _
+                           res.GetString("tmpLog1") & sLibPath & vbCrLf & _
                            res.GetString("tmpLog2") & DateTime.Now & _
-                           Chr(13) & Chr(10) & Chr(13) & Chr(10) & _
-                            res.GetString("tmpLog3") & Chr(13) & Chr(10) & _
-                                AddEmptyIndexToString() & Chr(13) & Chr(10) & Chr(13) & Chr(10) & _
-                            res.GetString("tmpLog4") & Chr(13) & Chr(10) & _
-                                AddFragmentIndexToString() & Chr(13) & Chr(10) & Chr(13) & Chr(10) & _
-                            res.GetString("tmpLog5") & Chr(13) & Chr(10) & _
+                           vbCrLf & vbCrLf & _
+                            res.GetString("tmpLog3") & vbCrLf & _
+                                AddEmptyIndexToString() & vbCrLf & vbCrLf & _
+                            res.GetString("tmpLog4") & vbCrLf & _
+                                AddFragmentIndexToString() & vbCrLf & vbCrLf & _
+                            res.GetString("tmpLog5") & vbCrLf & _
                             res.GetString("tmpLog6") & SubDirs.Length - 1 & _
-                            Chr(13) & Chr(10) & Chr(13) & Chr(10) & _
-                            res.GetString("tmpLog7") & Chr(13) & Chr(10) & _
-                            res.GetString("tmpLog8") & iUnusedIdx & Chr(13) & Chr(10) & _
-                            res.GetString("tmpLog9") & IndicesDatList.Length - 1 & Chr(13) & Chr(10) & Chr(13) & Chr(10) & _
-                            res.GetString("tmpLog10") & Chr(13) & Chr(10) & _
-                                tmpLibSys & Chr(13) & Chr(10) & _
-                            res.GetString("tmpLog11") & LibinfoSysListNeu.Length & Chr(13) & Chr(10) & Chr(13) & Chr(10) & _
-                            res.GetString("tmpLog12") & Chr(13) & Chr(10) & _
-                                tmpLibSysLog & Chr(13) & Chr(10) & _
-                            res.GetString("tmpLog13") & LibinfoSysListNeu.Length & Chr(13) & Chr(10) & Chr(13) & Chr(10) & _
-                            res.GetString("tmpLog14") & Chr(13) & Chr(10) & _
-                                tmpLibDat & Chr(13) & Chr(10) & _
-                            res.GetString("tmpLog15") & uiLibDatEntries & Chr(13) & Chr(10) & Chr(13) & Chr(10) & _
-                            res.GetString("tmpLog16") & Chr(13) & Chr(10) & _
-                                tmpLibDatLog & Chr(13) & Chr(10) & _
-                            res.GetString("tmpLog17") & uiLibDatEntries & Chr(13) & Chr(10) & Chr(13) & Chr(10) & Chr(13) & Chr(10)
+                            vbCrLf & vbCrLf & _
+                            res.GetString("tmpLog7") & vbCrLf & _
+                            res.GetString("tmpLog8") & iUnusedIdx & vbCrLf & _
+                            res.GetString("tmpLog9") & IndicesDatList.Length - 1 & vbCrLf & vbCrLf & _
+                            res.GetString("tmpLog10") & vbCrLf & _
+                                tmpLibSys & vbCrLf & _
+                            res.GetString("tmpLog11") & LibinfoSysListNeu.Length & vbCrLf & vbCrLf & _
+                            res.GetString("tmpLog12") & vbCrLf & _
+                                tmpLibSysLog & vbCrLf & _
+                            res.GetString("tmpLog13") & LibinfoSysListNeu.Length & vbCrLf & vbCrLf & _
+                            res.GetString("tmpLog14") & vbCrLf & _
+                                tmpLibDat & vbCrLf & _
+                            res.GetString("tmpLog15") & uiLibDatEntries & vbCrLf & vbCrLf & _
+                            res.GetString("tmpLog16") & vbCrLf & _
+                                tmpLibDatLog & vbCrLf & _
+                            res.GetString("tmpLog17") & uiLibDatEntries & vbCrLf & vbCrLf & vbCrLf
 
                 WriteLogFile(sLibPath & "\RepLib.log", sLogInfo)
 

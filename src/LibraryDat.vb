@@ -158,18 +158,18 @@ Module LibraryDat
                         ReDim Preserve LibraryDatListNeu(ulHelp)
                         LibraryDatListNeu(ulHelp).ulIdxNo = ulHelpIndexNr
                         sHelp1 = "00.00.00"
-                        LibraryDatListNeu(ulHelp).sSysId2 = sHelp1.PadRight(9, Chr(0))
+                        LibraryDatListNeu(ulHelp).sSysId2 = sHelp1.PadRight(9, vbNullChar)
                         LibraryDatListNeu(ulHelp).cMin = CByte(DateTime.Now.Minute)
                         LibraryDatListNeu(ulHelp).cHour = CByte(DateTime.Now.Hour)
                         LibraryDatListNeu(ulHelp).cDay = CByte(DateTime.Now.Day)
                         LibraryDatListNeu(ulHelp).cMon = CByte(DateTime.Now.Month)
                         LibraryDatListNeu(ulHelp).cYear = CUShort(DateTime.Now.Year)
                         sHelp1 = "unknown"
-                        LibraryDatListNeu(ulHelp).sIdxName = sHelp1.PadRight(64, Chr(0))
+                        LibraryDatListNeu(ulHelp).sIdxName = sHelp1.PadRight(64, vbNullChar)
                         sHelp1 = "unknown"
-                        LibraryDatListNeu(ulHelp).sProCode = sHelp1.PadRight(64, Chr(0))
+                        LibraryDatListNeu(ulHelp).sProCode = sHelp1.PadRight(64, vbNullChar)
                         sHelp1 = ""
-                        LibraryDatListNeu(ulHelp).sSpare2 = sHelp1.PadRight(64, Chr(0))
+                        LibraryDatListNeu(ulHelp).sSpare2 = sHelp1.PadRight(64, vbNullChar)
 
                         ulHelp += 1
                     End If
@@ -211,10 +211,10 @@ Module LibraryDat
 
             shVersion = 1
             sHelp1 = ""
-            sSysId1 = sHelp1.PadRight(9, Chr(0))
+            sSysId1 = sHelp1.PadRight(9, vbNullChar)
             lTimeSt = 1
-            sCreator = sHelp1.PadRight(9, Chr(0))
-            sSpare1 = sHelp1.PadRight(64, Chr(0))
+            sCreator = sHelp1.PadRight(9, vbNullChar)
+            sSpare1 = sHelp1.PadRight(64, vbNullChar)
 
             ulNumIdx = LibrarydLogList.Length
             ' ReDim without Preserve discards all earlier entries.
@@ -222,7 +222,7 @@ Module LibraryDat
             For ulHelp = 0 To LibrarydLogList.Length - 1
                 LibraryDatList(ulHelp).ulIdxNo = LibrarydLogList(ulHelp).ulIdxNo
                 sHelp1 = LibrarydLogList(ulHelp).sSysId2
-                LibraryDatList(ulHelp).sSysId2 = sHelp1.PadRight(9, Chr(0))
+                LibraryDatList(ulHelp).sSysId2 = sHelp1.PadRight(9, vbNullChar)
                 ' The log holds only the date, so minute and hour are set to 1.
                 LibraryDatList(ulHelp).cMin = 1
                 LibraryDatList(ulHelp).cHour = 1
@@ -232,11 +232,11 @@ Module LibraryDat
                 LibraryDatList(ulHelp).cMon = LibrarydLogList(ulHelp).cMon
                 LibraryDatList(ulHelp).cYear = LibrarydLogList(ulHelp).cYear
                 sHelp1 = LibrarydLogList(ulHelp).sIdxName
-                LibraryDatList(ulHelp).sIdxName = sHelp1.PadRight(64, Chr(0))
+                LibraryDatList(ulHelp).sIdxName = sHelp1.PadRight(64, vbNullChar)
                 sHelp1 = LibrarydLogList(ulHelp).sProCode
-                LibraryDatList(ulHelp).sProCode = sHelp1.PadRight(64, Chr(0))
+                LibraryDatList(ulHelp).sProCode = sHelp1.PadRight(64, vbNullChar)
                 sHelp1 = LibraryDatList(ulHelp).sSpare2
-                LibraryDatList(ulHelp).sSpare2 = sHelp1.PadRight(64, Chr(0))
+                LibraryDatList(ulHelp).sSpare2 = sHelp1.PadRight(64, vbNullChar)
             Next
         Catch ex As Exception
             MsgBox(ex.Message, MsgBoxStyle.Critical, "Sub_AddValuesToLibraryDat")
