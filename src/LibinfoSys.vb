@@ -111,7 +111,7 @@ Module LibinfoSys
                 If Not IsNumeric(d.Substring(3)) Then Continue For
                 iIDNr = d.Substring(3)
                 If iIDNr > 0 Then
-                    lPos1 = SearchIndexNr1(iIDNr)
+                    lPos1 = SearchIndexNr(iIDNr)
                     If lPos1 >= 0 Then
                         ReDim Preserve LibinfoSysListNeu(iPos)
                         LibinfoSysListNeu(iPos).iIdxNr = LibinfoSysList(lPos1).iIdxNr
@@ -149,7 +149,7 @@ Module LibinfoSys
     ''' <summary>
     ''' Returns the position of the first entry with this number, or -1.
     ''' </summary>
-    Private Function SearchIndexNr1(ByVal IndexNr As UInteger) As Long
+    Private Function SearchIndexNr(ByVal IndexNr As UInteger) As Long
         Dim iIndexNr As UInteger
         Dim x As UInteger
         For x = 0 To LibinfoSysList.Length - 1

@@ -135,7 +135,7 @@ Module LibraryDat
                 ulHelpIndexNr = CUInt(sHelp1.Substring(3))
                 ' Folders numbered 0 are ignored.
                 If ulHelpIndexNr > 0 Then
-                    lHelp = SearchIndexNr1(ulHelpIndexNr)
+                    lHelp = SearchIndexNr(ulHelpIndexNr)
                     If lHelp >= 0 Then
                         ' ReDim Preserve to the running count also cuts off any longer previous
                         ' contents. If no folder yields an entry, the old array and its length
@@ -185,7 +185,7 @@ Module LibraryDat
     ''' Linear search that returns the position of the first entry with IndexNr, or -1. With
     ''' duplicate numbers only the first is ever used.
     ''' </summary>
-    Private Function SearchIndexNr1(ByVal IndexNr As UInt32) As Long
+    Private Function SearchIndexNr(ByVal IndexNr As UInt32) As Long
         Dim ulHelp As UInt32
         Dim ulNumberofIdx As UInt32 = LibraryDatList.Length - 1
         Dim ulIdxIterator As UInt32
