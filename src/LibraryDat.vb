@@ -81,33 +81,33 @@ Module LibraryDat
             fs = New System.IO.FileStream(Path, _
                 System.IO.FileMode.Create)
             ' Create an instance of a BinaryWriter.
-            Dim br As New System.IO.BinaryWriter(fs, encLat1)
+            Dim bw As New System.IO.BinaryWriter(fs, encLat1)
 
             ' Write the header and the index entries to the file.
-            br.Write(IntegerToUint16(shVersion))
-            br.Write(sSysId1)
-            br.Write(LongToUint32(lTimeSt))
-            br.Write(sCreator)
-            br.Write(sSpare1)
+            bw.Write(IntegerToUint16(shVersion))
+            bw.Write(sSysId1)
+            bw.Write(LongToUint32(lTimeSt))
+            bw.Write(sCreator)
+            bw.Write(sSpare1)
             ' The header count comes from ulNumIdx, while the loop writes every element of
             ' LibraryDatListNeu. Both must be equal, or reading stops short or runs past the end.
             ' SearchNotExistIndexInLibraryDat makes them equal.
-            br.Write(LongToUint32(ulNumIdx))
+            bw.Write(LongToUint32(ulNumIdx))
             For i As Integer = 0 To LibraryDatListNeu.Length - 1
-                br.Write(LongToUint32(LibraryDatListNeu(i).ulIdxNo))
-                br.Write(LibraryDatListNeu(i).sSysId2)
-                br.Write(LibraryDatListNeu(i).cMin)
-                br.Write(LibraryDatListNeu(i).cHour)
-                br.Write(LibraryDatListNeu(i).cDay)
-                br.Write(LibraryDatListNeu(i).cMon)
-                br.Write(LibraryDatListNeu(i).cYear)
-                br.Write(LibraryDatListNeu(i).sIdxName)
-                br.Write(LibraryDatListNeu(i).sProCode)
-                br.Write(LibraryDatListNeu(i).sSpare2)
+                bw.Write(LongToUint32(LibraryDatListNeu(i).ulIdxNo))
+                bw.Write(LibraryDatListNeu(i).sSysId2)
+                bw.Write(LibraryDatListNeu(i).cMin)
+                bw.Write(LibraryDatListNeu(i).cHour)
+                bw.Write(LibraryDatListNeu(i).cDay)
+                bw.Write(LibraryDatListNeu(i).cMon)
+                bw.Write(LibraryDatListNeu(i).cYear)
+                bw.Write(LibraryDatListNeu(i).sIdxName)
+                bw.Write(LibraryDatListNeu(i).sProCode)
+                bw.Write(LibraryDatListNeu(i).sSpare2)
             Next
 
             ' Close the stream.
-            br.Close()
+            bw.Close()
             fs.Close()
         Catch ex As Exception
             MsgBox(ex.Message, MsgBoxStyle.Critical, "Sub_WriteLibraryDat")
