@@ -128,8 +128,9 @@ Module IndicesDat
         Try
             For Each f As String In SubDirs
                 ' Skips the three-character prefix; a folder whose rest is not a number is no index.
-                If Not IsNumeric(IO.Path.GetFileName(f).Substring(3)) Then Continue For
-                uIdxNr = IO.Path.GetFileName(f).Substring(3)
+                Dim d As String = IO.Path.GetFileName(f)
+                If Not IsNumeric(d.Substring(3)) Then Continue For
+                uIdxNr = d.Substring(3)
                 If uIdxNr <> uLast Then
                     Return uLast
                 Else
